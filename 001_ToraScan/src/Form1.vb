@@ -27,7 +27,7 @@ Public Class Form1
         Dim LoadPath, DeployPath As String
         ' Removing the file name gives its folder, e.g. C:\a\orignal_files\s1.jpg becomes
         ' C:\a\orignal_files.
-        LoadPath = FileName.Replace("\" & OpenFileDialog1.SafeFileName, "")
+        LoadPath = FileName.Replace(Path.DirectorySeparatorChar & OpenFileDialog1.SafeFileName, "")
         ' The folder name must be spelled "orignal_files" to map to C:\a\src_test, and that folder
         ' must already exist for Save to work.
         DeployPath = LoadPath.Replace("orignal_files", "src_test")
@@ -56,13 +56,13 @@ Public Class Form1
             'PictureBox1に表示する
             PictureBox1.Image = bmp2
 
-            fadd = DeployPath & "\TEST" & i.ToString("000") & ".jpg"
+            fadd = DeployPath & Path.DirectorySeparatorChar & "TEST" & i.ToString("000") & ".jpg"
             PictureBox1.Image.Save(fadd)
             i += 1
         Next
 
         MsgBox("(=^・^=)：src_test内に新ファイルを作ったニャン！！")
-        PictureBox1.Image = Image.FromFile(DeployPath & "\TEST000.jpg")
+        PictureBox1.Image = Image.FromFile(DeployPath & Path.DirectorySeparatorChar & "TEST000.jpg")
         ' The later steps rely on DirPath, so this menu must run first or Replace meets Nothing.
         DirPath = DeployPath
     End Sub
@@ -154,7 +154,7 @@ Public Class Form1
                 Dim bmp2 As Bitmap = bmp.Clone(Rectan, bmp.PixelFormat)
 
                 ''JPEG形式で保存する
-                bmp2.Save(SavePath + "Q" + i.ToString("000") + "\Seito" + j.ToString("000") + ".JPG")
+                bmp2.Save(SavePath + "Q" + i.ToString("000") + Path.DirectorySeparatorChar + "Seito" + j.ToString("000") + ".JPG")
                 ''解放する
                 bmp.Dispose()
                 bmp2.Dispose()

@@ -14,6 +14,8 @@ using System.Runtime.InteropServices;
 using System.Security;
 using Windows.Media.Ocr;
 using WindowsOcrEngine = Windows.Media.Ocr.OcrEngine;
+using BitmapFrame = System.Windows.Media.Imaging.BitmapFrame;
+using BitmapDecoder = Windows.Graphics.Imaging.BitmapDecoder;
 using Windows.Graphics.Imaging;
 
 namespace WINOCR
@@ -208,9 +210,6 @@ namespace WINOCR
                         wb.Sheets["猫の手"].Cells[s + 1, q + 1].Value = TxtText.Text;
                     }
                 }
-                // The finally block below shows its message on every exit, including after this
-                // one.
-                MessageBox.Show("(=^・^=)：SaitenFighterTora.xlsmのマクロ「猫の手を借りる」を実行するにゃ！！", "猫の手");
              }
             catch
             {
