@@ -48,7 +48,7 @@ Module Tests
     End Sub
 
     Sub SizeFitWritesEverySheet(form As Form1, top As String)
-        Dim messages = Answering(Path.Combine(top, "orignal_files", "s1.jpg"), Sub() Menu(form, "サイズ適正化ToolStripMenuItem"))
+        Dim messages = SizeFit(form, top)
         Dim box As PictureBox = Find(Of PictureBox)(form, "PictureBox1")
         For Each name In {"TEST000.jpg", "TEST001.jpg"}
             Using written As New Bitmap(Path.Combine(top, "src_test", name))
@@ -66,7 +66,7 @@ Module Tests
     End Sub
 
     Sub CutWritesOneFolderAFrame(form As Form1, top As String)
-        Answering(Path.Combine(top, "orignal_files", "s1.jpg"), Sub() Menu(form, "サイズ適正化ToolStripMenuItem"))
+        SizeFit(form, top)
         Dim grid As DataGridView = Find(Of DataGridView)(form, "DataGridView1")
         Menu(form, "枠斬り開始ToolStripMenuItem")
         Dim frames = {New Rectangle(10, 20, 100, 50), New Rectangle(30, 40, 60, 80)}
@@ -88,7 +88,7 @@ Module Tests
     End Sub
 
     Sub CallCatStartsOcr(form As Form1, top As String)
-        Answering(Path.Combine(top, "orignal_files", "s1.jpg"), Sub() Menu(form, "サイズ適正化ToolStripMenuItem"))
+        SizeFit(form, top)
         Dim ocr As String = Path.Combine(top, "Tora_OCR.EXE")
         File.WriteAllText(ocr, "#!/bin/sh" & vbLf & "touch ""$(dirname ""$0"")/ran""" & vbLf)
         Process.Start("chmod", "+x " & ocr).WaitForExit()
@@ -100,6 +100,11 @@ Module Tests
         Next
         Check(File.Exists(ran), "Tora_OCR.EXE ran")
     End Sub
+
+    ' サイズ適正化 with the first sheet picked.
+    Function SizeFit(form As Form1, top As String) As List(Of String)
+        Return Answering(Path.Combine(top, "orignal_files", "s1.jpg"), Sub() Menu(form, "サイズ適正化ToolStripMenuItem"))
+    End Function
 
     ' Runs the action while a timer answers the window on top: a message box (it has no Cancel
     ' button) is closed, the file dialog gets fileName once and is cancelled after that or when
