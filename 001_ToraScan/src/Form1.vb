@@ -16,6 +16,7 @@ Public Class Form1
             'selectedイメージファイルのパスが表示される
             FileName = OpenFileDialog1.FileName
             'ファイルへのフルパスを変数 FileNameに代入
+            If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
             PictureBox1.Image = Image.FromFile(FileName)
         Else
             MsgBox("(=^・^=)：ファイルが選ばれてないニャン！！")
@@ -36,7 +37,7 @@ Public Class Form1
         Dim fadd As String
         Dim i As Integer
         i = 0
-        Dim fs As String() = Directory.GetFiles(LoadPath)
+        Dim fs As String() = Directory.GetFiles(LoadPath, "*.jpg")
         For Each f In fs
 
             'bmp2の変数に画像ファイルの大きさを設定する
@@ -54,6 +55,7 @@ Public Class Form1
             bmp.Dispose()
             g.Dispose()
             'PictureBox1に表示する
+            PictureBox1.Image.Dispose()
             PictureBox1.Image = bmp2
 
             fadd = DeployPath & Path.DirectorySeparatorChar & "TEST" & i.ToString("000") & ".jpg"
@@ -62,8 +64,9 @@ Public Class Form1
         Next
 
         MsgBox("(=^・^=)：src_test内に新ファイルを作ったニャン！！")
+        PictureBox1.Image.Dispose()
         PictureBox1.Image = Image.FromFile(DeployPath & Path.DirectorySeparatorChar & "TEST000.jpg")
-        ' The later steps rely on DirPath, so this menu must run first or Replace meets Nothing.
+        ' The later steps rely on DirPath; until this menu sets it they only ask for a file.
         DirPath = DeployPath
     End Sub
 
@@ -88,6 +91,7 @@ Public Class Form1
             Dim p As New Pen(Color.Red, 2)
             g.DrawRectangle(p, PosX, PosY, e.X - PosX, e.Y - PosY)
             g.Dispose()
+            p.Dispose()
         End If
     End Sub
     Private Sub PictureBox1_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
@@ -97,11 +101,13 @@ Public Class Form1
             Dim g As Graphics = PictureBox1.CreateGraphics()
             Dim p As New Pen(Color.Red, 2)
             g.DrawRectangle(p, PosX, PosY, e.X - PosX, e.Y - PosY)
-            ' Frames must be dragged from top-left to bottom-right, or width and height come out
-            ' negative.
-            TrimWidth = e.X - PosX
-            TrimHeight = e.Y - PosY
+            ' A frame may be dragged either way; it is kept by its top-left corner and its size.
+            TrimWidth = Math.Abs(e.X - PosX)
+            TrimHeight = Math.Abs(e.Y - PosY)
+            PosX = Math.Min(PosX, e.X)
+            PosY = Math.Min(PosY, e.Y)
             g.Dispose()
+            p.Dispose()
         End If
 
 
@@ -116,6 +122,10 @@ Public Class Form1
 
 
     Private Sub 枠斬り終了ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 枠斬り終了ToolStripMenuItem.Click
+        If DirPath Is Nothing Then
+            MsgBox("(=^・^=)：ファイルが選ばれてないニャン！！")
+            Exit Sub
+        End If
         Dim g As Graphics = PictureBox1.CreateGraphics()
         Dim p As New Pen(Color.Red, 2)
         ' Both folder names are stripped to reach the parent, e.g. C:\a\src_test becomes C:\a\, so
@@ -142,7 +152,7 @@ Public Class Form1
 
             ' j restarts for each question, so SeitoNNN counts sheets within one folder.
             j = 0
-            Dim fs As String() = Directory.GetFiles(LoadPath)
+            Dim fs As String() = Directory.GetFiles(LoadPath, "*.jpg")
             For Each f As String In fs
                 ''切り出す領域を指定する
                 Dim Rectan As New Rectangle(ImportX, ImportY, ImportWidth, ImportHeight)
@@ -162,12 +172,17 @@ Public Class Form1
             Next
 
         Next
-        p = Nothing
+        p.Dispose()
+        g.Dispose()
 
         MsgBox("(=^・^=)：枠切り取り作業終了だニャン！！", , "猫の手")
     End Sub
 
     Private Sub 猫を呼ぶToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 猫を呼ぶToolStripMenuItem.Click
+        If DirPath Is Nothing Then
+            MsgBox("(=^・^=)：ファイルが選ばれてないニャン！！")
+            Exit Sub
+        End If
         DirPath = DirPath.Replace("src_test", "")
         DirPath = DirPath.Replace("orignal_files", "")
         ' The OCR program must sit in the parent folder, e.g. C:\a\Tora_OCR.EXE.

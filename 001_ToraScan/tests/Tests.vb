@@ -45,9 +45,13 @@ Module Tests
         Key(grid, Keys.Enter)
         Check(grid.Rows.Count = 3, "rows besides the new-row line: " & (grid.Rows.Count - 1))
         Check(Row(grid, 1) = "10,20,100,50", "the frame's row: " & Row(grid, 1))
+        Drag(form, 110, 70, 10, 20)
+        Key(grid, Keys.Enter)
+        Check(Row(grid, 2) = "10,20,100,50", "the frame dragged up and left: " & Row(grid, 2))
     End Sub
 
     Sub SizeFitWritesEverySheet(form As Form1, top As String)
+        File.WriteAllText(Path.Combine(top, "orignal_files", "Thumbs.db"), "")
         Dim messages = SizeFit(form, top)
         Dim box As PictureBox = Find(Of PictureBox)(form, "PictureBox1")
         For Each name In {"TEST000.jpg", "TEST001.jpg"}
@@ -66,7 +70,9 @@ Module Tests
     End Sub
 
     Sub CutWritesOneFolderAFrame(form As Form1, top As String)
+        Check(Answering(Nothing, Sub() Menu(form, "枠斬り終了ToolStripMenuItem")).Count = 1, "before サイズ適正化, only a message")
         SizeFit(form, top)
+        File.WriteAllText(Path.Combine(top, "src_test", "Thumbs.db"), "")
         Dim grid As DataGridView = Find(Of DataGridView)(form, "DataGridView1")
         Menu(form, "枠斬り開始ToolStripMenuItem")
         Dim frames = {New Rectangle(10, 20, 100, 50), New Rectangle(30, 40, 60, 80)}
@@ -88,6 +94,7 @@ Module Tests
     End Sub
 
     Sub CallCatStartsOcr(form As Form1, top As String)
+        Check(Answering(Nothing, Sub() Menu(form, "猫を呼ぶToolStripMenuItem")).Count = 1, "before サイズ適正化, only a message")
         SizeFit(form, top)
         Dim ocr As String = Path.Combine(top, "Tora_OCR.EXE")
         File.WriteAllText(ocr, "#!/bin/sh" & vbLf & "touch ""$(dirname ""$0"")/ran""" & vbLf)

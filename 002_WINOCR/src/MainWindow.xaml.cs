@@ -46,6 +46,11 @@ namespace WINOCR
             // ユーザのプロファイルから使用する OCR 処理言語のリストを生成
             // 通常、日本語 OS の場合は日本語と英語の OCR エンジンが使用可能です
             this.engine = WindowsOcrEngine.TryCreateFromUserProfileLanguages();
+            if (this.engine == null)
+            {
+                MessageBox.Show("(=^・^=)：OCRを使える言語が入っていないにゃ！！");
+                this.BtnSelect.IsEnabled = this.buttonTora.IsEnabled = this.button.IsEnabled = false;
+            }
             // The Excel button starts hidden, so button_Click runs only if it is made visible.
             this.button.Visibility = Visibility.Collapsed;
         }
@@ -210,14 +215,12 @@ namespace WINOCR
                         wb.Sheets["猫の手"].Cells[s + 1, q + 1].Value = TxtText.Text;
                     }
                 }
-             }
-            catch
-            {
-                return;
-            }
-            finally
-            {
                 MessageBox.Show("(=^・^=)：SaitenFighterTora.xlsmのマクロ「猫の手を借りる」を実行するにゃ！！", "猫の手");
+             }
+            catch (Exception ex)
+            {
+                MessageBox.Show("(=^・^=)：途中で止まったにゃ！！\n" + ex.Message, "猫の手");
+                return;
             }
         }
 
@@ -248,7 +251,7 @@ namespace WINOCR
             wb = excel.Workbooks.Add();
             excel.Visible = true;
             //切り取った画像のパスを保管
-            string Dpath = TxtPath.Text.Replace(@"Q000\Seito000.JPG","");
+            string Dpath = Path.GetDirectoryName(Path.GetDirectoryName(TxtPath.Text)) + "\\";
             string Qpath;
             try
             {
@@ -268,16 +271,14 @@ namespace WINOCR
                         wb.Sheets[1].Cells[s +1, q + 1].Value = TxtText.Text;
                     }
                 }
-            }
-            catch
-            {
-                // Any failure stops the whole run silently. Cells already written stay in the open
-                // workbook, and the finally message still appears.
-                return;
-            }
-            finally
-            {
                 MessageBox.Show("(=^・^=)：頑張って仕事をしたにゃ！！", "猫の手");
+            }
+            catch (Exception ex)
+            {
+                // Any failure stops the whole run. Cells already written stay in the open workbook,
+                // and the message says what stopped it.
+                MessageBox.Show("(=^・^=)：途中で止まったにゃ！！\n" + ex.Message, "猫の手");
+                return;
             }
         }
     }
