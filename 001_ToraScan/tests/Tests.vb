@@ -4,11 +4,11 @@ Module Tests
     Dim passed, failed As Integer
 
     Sub Main()
-        Run("T2 T3: a drag after 枠斬り開始 keeps the frame, Enter adds its row", AddressOf DragThenEnterAddsFrameRow)
-        Run("T1: サイズ適正化 writes every sheet at the picture box's size", AddressOf SizeFitWritesEverySheet)
-        Run("T1: a cancelled dialog writes nothing", AddressOf SizeFitCancelledWritesNothing)
-        Run("T4: 枠斬り終了 cuts every sheet to every frame", AddressOf CutWritesOneFolderAFrame)
-        Run("T5: 猫を呼ぶ starts Tora_OCR.EXE", AddressOf CallCatStartsOcr)
+        Run("a drag after 枠斬り開始 keeps the frame, Enter adds its row", AddressOf DragThenEnterAddsFrameRow)
+        Run("サイズ適正化 writes every sheet at the picture box's size", AddressOf SizeFitWritesEverySheet)
+        Run("サイズ適正化 with its dialog cancelled writes nothing", AddressOf SizeFitCancelledWritesNothing)
+        Run("枠斬り終了 cuts every sheet to every frame", AddressOf CutWritesOneFolderAFrame)
+        Run("猫を呼ぶ starts Tora_OCR.EXE", AddressOf CallCatStartsOcr)
         Console.WriteLine(passed & " passed, " & failed & " failed")
         Environment.Exit(If(failed = 0, 0, 1))
     End Sub
