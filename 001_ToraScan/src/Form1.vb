@@ -114,8 +114,8 @@ Public Class Form1
     End Sub
 
     Private Sub DataGridView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView1.KeyDown
-        ' Enter (13) records the last frame drawn; pressing it twice adds the same frame twice.
-        If e.KeyValue = 13 Then
+        ' Enter records the last frame drawn; pressing it twice adds the same frame twice.
+        If e.KeyCode = Keys.Enter Then
             Me.DataGridView1.Rows.Add(New Object() {PosX, PosY, TrimWidth, TrimHeight})
         End If
     End Sub
@@ -186,8 +186,7 @@ Public Class Form1
         DirPath = DirPath.Replace("src_test", "")
         DirPath = DirPath.Replace("orignal_files", "")
         ' The OCR program must sit in the parent folder, e.g. C:\a\Tora_OCR.EXE.
-        Dim TexOCRPath As String = DirPath + "Tora_OCR.EXE"
-        Process1.StartInfo.FileName = TexOCRPath
+        Process1.StartInfo.FileName = DirPath + "Tora_OCR.EXE"
         Process1.Start()
 
     End Sub
