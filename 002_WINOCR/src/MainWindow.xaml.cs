@@ -13,7 +13,6 @@ using System.IO;
 using System.Runtime.InteropServices;
 using System.Security;
 using Windows.Media.Ocr;
-using WindowsOcrEngine = Windows.Media.Ocr.OcrEngine;
 using BitmapFrame = System.Windows.Media.Imaging.BitmapFrame;
 using BitmapDecoder = Windows.Graphics.Imaging.BitmapDecoder;
 using Windows.Graphics.Imaging;
@@ -34,18 +33,18 @@ namespace WINOCR
         public static extern bool DeleteObject(IntPtr hObject);
 
         // OCR 用の OcrEngine オブジェクト
-        private WindowsOcrEngine engine;
+        private OcrEngine engine;
       
         /// <summary>
         /// コンストラクタ。
         /// </summary>
         public MainWindow()
         {
-            // Returns null when no user profile language has OCR support.
             InitializeComponent();
             // ユーザのプロファイルから使用する OCR 処理言語のリストを生成
             // 通常、日本語 OS の場合は日本語と英語の OCR エンジンが使用可能です
-            this.engine = WindowsOcrEngine.TryCreateFromUserProfileLanguages();
+            // Returns null when no user profile language has OCR support.
+            this.engine = OcrEngine.TryCreateFromUserProfileLanguages();
             if (this.engine == null)
             {
                 MessageBox.Show("(=^・^=)：OCRを使える言語が入っていないにゃ！！");
